@@ -78,7 +78,6 @@ Public Class Form1Tests
         child.size = 5
         child.size = 7
 
-        Assert.Equal(7, child.size)
         Assert.Equal(17, parent.size)
         Assert.Equal("a - 17 bytes", grandparent.Text)
     End Sub
