@@ -47,7 +47,12 @@ Partial Public Class Form1
 
     'sums up contents of directory, adds that to parent
     Private Function folderSize(ByRef directory As DirectoryInfo, ByRef nodes As TreeNodeCollection) As Double
-        Dim files As FileInfo() = directory.GetFiles() 'gets all ffiles in this dir
+        Dim files As FileInfo()
+        Try
+            files = directory.GetFiles() 'gets all ffiles in this dir
+        Catch ex As UnauthorizedAccessException
+            Return 0 'a folder that can't be read is left out of the tree
+        End Try
         Dim node As New myNode(directory.Name, Me) 'creates node using the dir's name
         ' The node is added before any sizes are set so that its Parent is already set and the
         ' file sizes added below reach all ancestors.
@@ -66,7 +71,8 @@ Partial Public Class Form1
         Dim dirs As DirectoryInfo() = directory.GetDirectories()
         Dim d As DirectoryInfo
         For Each d In dirs
-            folderSize(d, node.Nodes) 'recursive call to get inner directorys
+            ' A linked folder is not followed: a link to a folder above would be scanned without end.
+            If (d.Attributes And FileAttributes.ReparsePoint) = 0 Then folderSize(d, node.Nodes) 'recursive call to get inner directorys
             If cancel Then Return 0
         Next d
 

@@ -47,6 +47,30 @@ Public Class Form1Tests
         Assert.Equal({"inner - 50 bytes"}, Texts(nodes(0).Nodes(0).Nodes))
     End Sub
 
+    Private Declare Function chmod Lib "libc" (ByVal path As String, ByVal mode As Integer) As Integer
+    Private Declare Function symlink Lib "libc" (ByVal target As String, ByVal link As String) As Integer
+    Private Declare Function seteuid Lib "libc" (ByVal euid As Integer) As Integer
+
+    <Fact>
+    Public Sub ScanLeavesOutAFolderItCannotReadAndDoesNotFollowALinkedOne()
+        MakeFile("top/file", 100)
+        MakeFile("top/locked/file", 10)
+        MakeFile("other/file", 50)
+        symlink(Path.Combine(root, "other"), Path.Combine(root, "top/link"))
+        chmod(Path.Combine(root, "top/locked"), 0)
+        Dim nodes As TreeNodeCollection
+        seteuid(65534) ' root reads every folder, so the scan runs as nobody
+        Try
+            nodes = Scan("top")
+        Finally
+            seteuid(0)
+            chmod(Path.Combine(root, "top/locked"), &O755)
+        End Try
+
+        Assert.Equal({"top - 100 bytes"}, Texts(nodes))
+        Assert.Empty(nodes(0).Nodes)
+    End Sub
+
     <Fact>
     Public Sub AFolderLargerThanOneScannedBeforeItGoesInFront()
         MakeFile("small/file", 10)
